@@ -232,6 +232,7 @@ Public Class D200Control_RS232C
 		' Startup continues after a failed open; the *IDN? write below then fails and the program
 		' ends there.
 		If g_hComm = -1 Then MessageBox.Show("通信に失敗しました。")
+		RS232C.GetCommState(g_hComm, typDCB)
 		'9600bpsに設定
 		typDCB.BaudRate = 9600
 		typDCB.fBitFields = 1 Or 8192
@@ -262,7 +263,7 @@ Public Class D200Control_RS232C
 		End If
 		fncReceiveString()			 		'データを受信する
 		'機器に正しいコントローラ名が返していればOK
-		If Strings.Left(g_message, 9) <> "VALNEMEX,D2" Then
+		If Strings.Left(g_message, 11) <> "VALNEMEX,D2" Then
 			MsgBox("ポート１にD200シリーズコントローラを接続してください")
 			End
 		End If
