@@ -4,12 +4,23 @@
 '* of the other tests is hidden by then, or not yet started.
 '********************************************************************
 Public Class EndingTests
+	Implements IDisposable
 
-	Private Shared Function Run(ByVal com1 As String) As Process
+	Private ReadOnly m_programs As New List(Of Process)
+
+	Private Function Run(ByVal com1 As String) As Process
 		Dim info As New ProcessStartInfo("mono", """" & Here("D200ControlRS232C.exe") & """") With {.UseShellExecute = False}
 		info.EnvironmentVariables("COM1") = com1
-		Return Process.Start(info)
+		m_programs.Add(Process.Start(info))
+		Return m_programs.Last()
 	End Function
+
+	'a program that a failed test left running would stand in the way of the next
+	Public Sub Dispose() Implements IDisposable.Dispose
+		For Each program As Process In m_programs
+			If Not program.HasExited Then program.Kill()
+		Next
+	End Sub
 
 	Private Shared Function XDo(ByVal args As String) As String
 		Dim info As New ProcessStartInfo("timeout", "15 xdotool " & args) With {.UseShellExecute = False, .RedirectStandardOutput = True}
@@ -36,9 +47,15 @@ Public Class EndingTests
 	<Fact>
 	Public Sub Start_WithoutAController_TellsTwiceAndEnds()
 		Dim program As Process = Run("/nonexistent/d200")
-		'通信に失敗しました。 and then ポート１にD200シリーズコントローラを接続してください each wait for OK
+		'通信に失敗しました。 and then ポート１にD200シリーズコントローラを接続してください, each waiting for its OK
+		Dim button As String = ""
 		For Each box As Integer In {1, 2}
-			Assert.False(program.WaitForExit(3000), "ended before message box " & box)
+			Dim last As String = button
+			Assert.True(WaitFor(Function()
+									button = XDo("search --onlyvisible --name ^OK$")
+									Return button <> "" AndAlso button <> last
+								End Function, 15), "no message box " & box)
+			Assert.False(program.HasExited, "ended before message box " & box)
 			XDo("key Return")
 		Next
 		Assert.True(program.WaitForExit(10000))

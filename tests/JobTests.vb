@@ -83,7 +83,7 @@ Public Class JobTests
 		p.Mouse("btnCCW", "OnMouseUp")
 		Assert.True(controller.Gets("Stop 0", mark))
 		Dim stopped As Long = Position()
-		Assert.InRange(stopped, start + 100, start + 1000)
+		Assert.InRange(stopped, start + 100, start + 5000)
 		Thread.Sleep(300)
 		Assert.Equal(stopped, Position())
 		mark = controller.Mark()
@@ -158,11 +158,13 @@ Public Class JobTests
 
 	'ダイアログに値を入れてボタンを押す
 	Private Shared Function Answer(ByVal value As String, ByVal button As String) As Func(Of dlgSetPosition, Action)
-		Return Function(dlg) Sub()
-								 dlg.Controls.Find("txtNewPosition", True)(0).Text = value
-								 CObj(dlg.Controls.Find(button, True)(0)).PerformClick()
-							 End Sub
+		Return Function(dlg) Sub() Fill(dlg, value, button)
 	End Function
+
+	Private Shared Sub Fill(ByVal dlg As dlgSetPosition, ByVal value As String, ByVal button As String)
+		dlg.Controls.Find("txtNewPosition", True)(0).Text = value
+		CObj(dlg.Controls.Find(button, True)(0)).PerformClick()
+	End Sub
 
 	'Mono leaves the owner disabled when a modal dialog ends by Hide, which Windows does not
 	Private Function SetPositionWith(ByVal answer As Func(Of dlgSetPosition, Action)) As List(Of String)

@@ -30,11 +30,12 @@ Public Class StandIn
 
 	Public Sub New()
 		m_sim = Process.Start(New ProcessStartInfo("mono", """" & Here("D200Sim.exe") & """ " & Link) With {.UseShellExecute = False, .RedirectStandardOutput = True})
-		AddHandler m_sim.OutputDataReceived, Sub(sender, e)
-												 SyncLock m_lines
-													 If e.Data IsNot Nothing Then m_lines.Add(e.Data)
-												 End SyncLock
-											 End Sub
+		AddHandler m_sim.OutputDataReceived,
+			Sub(sender, e)
+				SyncLock m_lines
+					If e.Data IsNot Nothing Then m_lines.Add(e.Data)
+				End SyncLock
+			End Sub
 		m_sim.BeginOutputReadLine()
 		Assert.True(WaitFor(Function() File.Exists(Link)), "the stand-in made no link")
 	End Sub
@@ -110,26 +111,30 @@ Public Class ProgramOnStandIn
 	'********************************************************************
 	Public Function Answering(ByVal body As Action, Optional ByVal answer As Func(Of dlgSetPosition, Action) = Nothing) As List(Of String)
 		Dim messages As New List(Of String)
+		Dim pending As Boolean = False
+		Dim watch As New Windows.Forms.Timer With {.Interval = 50}
+		AddHandler watch.Tick,
+			Sub()
+				For Each open As Form In Application.OpenForms.Cast(Of Form).ToList()
+					If Not open.Visible OrElse TypeOf open Is D200Control_RS232C.D200Control_RS232C Then
+						Continue For
+					ElseIf TypeOf open Is dlgSetPosition Then
+						If pending OrElse answer Is Nothing Then Continue For
+						Dim act As Action = answer(open)
+						pending = True
+						open.BeginInvoke(
+							Sub()
+								act()
+								pending = False
+							End Sub)
+					Else
+						'Mono's message box keeps its text in msgbox_text
+						messages.Add(open.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(open))
+						open.Close()
+					End If
+				Next
+			End Sub
 		Ui(Sub()
-			   Dim pending As Boolean = False
-			   Dim watch As New Windows.Forms.Timer With {.Interval = 50}
-			   AddHandler watch.Tick, Sub()
-										  For Each open As Form In Application.OpenForms.Cast(Of Form).ToList()
-											  If Not open.Visible OrElse TypeOf open Is D200Control_RS232C.D200Control_RS232C Then Continue For
-											  If TypeOf open Is dlgSetPosition Then
-												  If pending OrElse answer Is Nothing Then Continue For
-												  Dim act As Action = answer(open)
-												  pending = True
-												  open.BeginInvoke(Sub()
-																	   act()
-																	   pending = False
-																   End Sub)
-											  Else
-												  messages.Add(open.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(open))
-												  open.Close()
-											  End If
-										  Next
-									  End Sub
 			   watch.Start()
 			   body()
 			   watch.Dispose()
