@@ -53,13 +53,13 @@ Public Class JobTests
 	<Fact>
 	Public Sub Monitoring_ShowsMovingThenStoppedWithThePosition()
 		p.Click("rbtStepMode")
-		p.SetText("txtStep", "200")
+		p.SetText("txtStep", "500")
 		Dim start As Long = Position()
 		Press("btnCCW")
 		Assert.Equal("動作中", p.Text("txtStatus"))
 		'the timer goes on polling by itself
 		Assert.True(WaitFor(Function() p.Text("txtStatus") = "停止"))
-		Assert.Equal(start + 200, Position())
+		Assert.Equal(start + 500, Position())
 	End Sub
 
 	<Fact>
@@ -91,32 +91,33 @@ Public Class JobTests
 		Assert.True(controller.Gets("Axis1:Unit 0:Selsp 0:LSpeed0 100:Rate0 10:FSpeed0 1000:Pulse 99999999:GO CCW", mark))
 	End Sub
 
-	<Fact>
-	Public Sub StepMove_AddsOrTakesOffThePulsesAndStopsAtTheLimit()
+	'速い駆動速度でステップ移動する
+	Private Sub StepBy(ByVal pulses As Long, ByVal button As String)
 		p.Click("rbtStepMode")
 		p.SetText("txtSpeed", "999999")
-		p.SetText("txtStep", "1000")
+		p.SetText("txtStep", CStr(pulses))
+		Press(button)
+	End Sub
+
+	<Fact>
+	Public Sub StepMove_AddsOrTakesOffThePulsesAndStopsAtTheLimit()
 		Dim start As Long = Position()
-		Press("btnCCW")							'"<  (+)"
+		StepBy(1000, "btnCCW")					'"<  (+)"
 		Assert.True(WaitFor(Function() Position() = start + 1000))
-		Press("btnCW")							'"(-)  >"
+		StepBy(1000, "btnCW")					'"(-)  >"
 		Assert.True(WaitFor(Function() Position() = start))
-		p.SetText("txtStep", "300000")
-		Press("btnCCW")
+		StepBy(300000, "btnCCW")
 		Assert.True(WaitFor(Function() p.Text("txtStatus") = "ＣＷリミット検出"))
 		Assert.Equal(100000, Position())
-		p.SetText("txtStep", CStr(100000 - start))
-		Press("btnCW")
+		StepBy(100000 - start, "btnCW")
 		Assert.True(WaitFor(Function() Position() = start))
 	End Sub
 
 	<Fact>
 	Public Sub OriginReturn_SendsTheMethodAndReturnsToZero()
-		p.Click("rbtStepMode")
-		p.SetText("txtSpeed", "999999")
-		p.SetText("txtStep", "500")
-		Press("btnCCW")
-		Assert.True(WaitFor(Function() Position() <> 0))
+		Dim start As Long = Position()
+		StepBy(500, "btnCCW")
+		Assert.True(WaitFor(Function() Position() = start + 500))
 		p.Click("rbtOrgMode")
 		p.Ui(Sub() CType(p.Ctl("cmbOrg"), ComboBox).SelectedIndex = 2)
 		Dim mark As Integer = controller.Mark()
