@@ -48,7 +48,9 @@ Public Class StandIn
 	End Function
 
 	Public Function Mark() As Integer
-		Return Received().Count
+		SyncLock m_lines
+			Return m_lines.Count
+		End SyncLock
 	End Function
 
 	Public Function Gets(ByVal line As String, Optional ByVal from As Integer = 0) As Boolean

@@ -38,10 +38,6 @@ Module D200Sim
 			Return From + Math.Sign(way) * Math.Min(Math.Abs(way), Value("FSpeed0") * (DateTime.UtcNow - Since).TotalSeconds)
 		End Function
 
-		Function Moving() As Boolean
-			Return Position() <> Target
-		End Function
-
 		Sub MoveTo(ByVal goal As Double)
 			From = Position()
 			Target = Math.Max(-LIMIT, Math.Min(LIMIT, goal))
@@ -74,7 +70,7 @@ Module D200Sim
 				replies.Add(If(g_iAxis = 1 Or g_iAxis = 2, "1", "0"))
 			ElseIf key = "SB1?" Then
 				Dim at As Double = ax.Position()
-				replies.Add(If(ax.Moving(), &H40, If(ax.AtOrigin, &H10, If(Math.Abs(at) >= LIMIT, &H2, 0))).ToString())
+				replies.Add(If(at <> ax.Target, &H40, If(ax.AtOrigin, &H10, If(Math.Abs(at) >= LIMIT, &H2, 0))).ToString())
 			ElseIf key = "SB2?" Then
 				Dim at As Double = ax.Position()
 				replies.Add(((If(at >= LIMIT, 1, 0)) Or (If(at <= -LIMIT, 2, 0))).ToString())
