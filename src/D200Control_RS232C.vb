@@ -112,7 +112,7 @@ Public Class D200Control_RS232C
 	'********************************************************************
 	Private Sub btnCCW_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles btnCW.MouseDown
 		' This handler is wired to btnCW, the ">>>" button, and drives in the CCW direction.
-		fncCheckSpeed()
+		If fncCheckSpeed() = False Then Exit Sub
 		g_strDirection = "CCW"
 		g_flgTimeOut = 0
 		' Only continuous mode moves on mouse down; step and origin modes send their command on
@@ -138,7 +138,7 @@ Public Class D200Control_RS232C
 	Private Sub btnCW_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles btnCCW.MouseDown
 		' This handler is wired to btnCCW, the "<<<" button, so that button drives in the CW
 		' direction.
-		fncCheckSpeed()
+		If fncCheckSpeed() = False Then Exit Sub
 		g_strDirection = "CW"
 		g_flgTimeOut = 0
 		If g_flgMode = 0 Then
@@ -165,7 +165,7 @@ Public Class D200Control_RS232C
 			' below repeats that.
 			btnStop_Click(btnStop, New System.EventArgs())	'連続移動モードならば全軸の停止とする
 			g_flgStop = True
-		Else
+		ElseIf fncCheckSpeed() Then
 			fncMoveStage()				'ステップ移動、原点復帰モードの場合にステージを駆動する
 		End If
 		Timer1.Enabled = True			'ステージの状態をモニターするタイマーを再スタート
@@ -370,11 +370,11 @@ Public Class D200Control_RS232C
 	'*          場合、それを明記した警告ダイアログボックスを呼び出す。
 	'*
 	'********************************************************************
-	Private Function fncCheckSpeed()
+	Private Function fncCheckSpeed() As Boolean
 		'入力データの確認
 		If fncCheckData(txtLSpeed, 1, 9999) = False Then
-			' Checking stops at the first bad field, so each press gives at most one message and
-			' one focus move, and nothing is returned to the caller.
+			' Checking stops at the first bad field, so each check gives at most one message and
+			' one focus move, and False keeps the caller from sending the move.
 			MessageBox.Show("初速度が不正です。")
 			Exit Function
 		End If
@@ -388,6 +388,7 @@ Public Class D200Control_RS232C
 			MessageBox.Show("駆動速度が不正です。")
 			Exit Function
 		End If
+		fncCheckSpeed = True
 	End Function
 
 	'********************************************************************
@@ -524,7 +525,7 @@ Public Class D200Control_RS232C
 					Exit Do							'無限ループから脱出する
 				End If
 				'正常に受信できていれば
-				g_message = g_message & g_rDATA						'受信データを更なる受信データのためにとっておく
+				g_message = g_message & Strings.Left(g_rDATA, lpWorkLong)	'受信データを更なる受信データのためにとっておく
 				' One byte is read per pass, so a reply ends at a CR or after 102 reads. At about
 				' 25 ms per read (15 ms x 1 byte + 10 ms), the worst-case wait is near 2.5 s.
 				If intWaitCounter > MAX_TIMEOUT_COUNTER Then Exit Do	'時間がたち過ぎていればループから

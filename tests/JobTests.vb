@@ -142,6 +142,17 @@ Public Class JobTests
 		Assert.Equal({"駆動速度が不正です。"}, press())
 		p.SetText("txtSpeed", "999999")
 		Assert.Empty(press())
+		'a refused press sends no move: in step mode on its release, in continuous mode at once
+		p.SetText("txtLSpeed", "abc")
+		Dim mark As Integer = controller.Mark()
+		p.Answering(Sub()
+						Me.Press("btnCCW")
+						p.Click("rbtContinueMode")
+						Me.Press("btnCCW")
+						Me.Press("btnCW")
+					End Sub)
+		Assert.True(WaitFor(Function() controller.Received(mark).FindAll(Function(line) line = "Stop 0").Count = 2))
+		Assert.DoesNotContain(controller.Received(mark), Function(line) line.ToUpper().Contains(":GO "))
 	End Sub
 
 	<Fact>
