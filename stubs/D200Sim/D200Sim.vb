@@ -105,8 +105,6 @@ Module D200Sim
 		Dim slavePath As String = Marshal.PtrToStringAnsi(ptsname(master))
 		'相手側も開いたままにして、プログラムがいない間も読み出しが失敗しないようにする
 		OpenFile(slavePath, O_RDWR Or O_NOCTTY)
-		'A controller answers at once, and the program waits only 25 ms a byte: compile the reply path before the link exists
-		System.Text.Encoding.ASCII.GetBytes(Serve("*IDN?")(0) & vbCr)
 		File.Delete(args(0))
 		symlink(slavePath, args(0))
 		Console.WriteLine("D200Sim: " & args(0) & " -> " & slavePath)
