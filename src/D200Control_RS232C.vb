@@ -103,14 +103,14 @@ Public Class D200Control_RS232C
 	End Sub
 
 	'********************************************************************
-	'* Procedure: btnCCW_MouseDown()
+	'* Procedure: btnCW_MouseDown()
 	'*
 	'* Purpose: ">>>"、もしくは"(-)  >"ボタンをマウスダウンしたときに呼ば
 	'*          れる。駆動方向をCCW方向にし、連続移動モードの場合は、マウ
 	'*          スアップされるまでステージを連続してCCW方向へ移動させる。
 	'*
 	'********************************************************************
-	Private Sub btnCCW_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles btnCW.MouseDown
+	Private Sub btnCW_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles btnCW.MouseDown
 		' This handler is wired to btnCW, the ">>>" button, and drives in the CCW direction.
 		If fncCheckSpeed() = False Then Exit Sub
 		g_strDirection = "CCW"
@@ -128,14 +128,14 @@ Public Class D200Control_RS232C
 	End Sub
 
 	'********************************************************************
-	'* Procedure: btnCW_MouseDown()
+	'* Procedure: btnCCW_MouseDown()
 	'*
 	'* Purpose: "<<<"、もしくは"<  (+)"ボタンをマウスダウンしたときに呼ば
 	'*          れる。駆動方向をCW方向にし、連続移動モードの場合は、マウ
 	'*          スアップされるまでステージを連続してCW方向へ移動させる。
 	'*
 	'********************************************************************
-	Private Sub btnCW_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles btnCCW.MouseDown
+	Private Sub btnCCW_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles btnCCW.MouseDown
 		' This handler is wired to btnCCW, the "<<<" button, so that button drives in the CW
 		' direction.
 		If fncCheckSpeed() = False Then Exit Sub
@@ -276,13 +276,13 @@ Public Class D200Control_RS232C
 	End Sub
 
 	'********************************************************************
-	'* Procedure: btnAxisX_CheckedChanged()
+	'* Procedure: rbtAxisX_CheckedChanged()
 	'*
 	'* Purpose: 操作軸選択ラジオボタン"X"がオンになったとき呼ばれる。
 	'*          制御対象軸をX軸にする。
 	'*
 	'********************************************************************
-	Private Sub btnAxisX_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles rbtAxisX.CheckedChanged
+	Private Sub rbtAxisX_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles rbtAxisX.CheckedChanged
 		g_iAxis = 1									'軸の選択
 		g_flgTimeOut = 0
 	End Sub
