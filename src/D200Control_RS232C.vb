@@ -92,9 +92,6 @@ Public Class D200Control_RS232C
 	'*
 	'********************************************************************
 	Private Sub rbtOrgMode_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rbtOrgMode.CheckedChanged
-		Dim lngIndex As Short = 1
-		Dim strORGNo As String = "ORG "
-
 		btnCCW.text = "原点復帰開始"
 		btnCW.text = "原点復帰開始"
 		g_flgMode = 2
