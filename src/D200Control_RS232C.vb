@@ -233,7 +233,7 @@ Public Class D200Control_RS232C
 		'9600bpsに設定
 		typDCB.BaudRate = 9600
 		typDCB.fBitFields = 1 Or 8192
-		typDCB.ByteSize = 8 And &HFF	'8ビットのビット構造
+		typDCB.ByteSize = 8				'8ビットのビット構造
 		typDCB.Parity = 0				'パリティは無し（なし＝０，奇数＝１，偶数＝２，マーク＝３，スペース＝４）
 		typDCB.StopBits = 0				'ストップビットは１ビット
 
@@ -562,7 +562,7 @@ Public Class D200Control_RS232C
 			Case 2 									'原点復帰モードの時
 				' The origin method is sent in its own command before GO ORG. The list index is
 				' zero based, so "ORG 1" sends Memsw0 1 and "ORG 12" sends 12.
-				fncSendString("Axis" & g_iAxis & ":Memsw0 " & CInt(cmbOrg.SelectedIndex + 1))
+				fncSendString("Axis" & g_iAxis & ":Memsw0 " & (cmbOrg.SelectedIndex + 1))
 				fncSendString("Axis" & g_iAxis & ":Unit 0" & ":Selsp 0" & ":LSpeed0 " & txtLSpeed.Text & ":Rate0 " & txtRate.Text & ":FSpeed0 " & txtSpeed.Text & ":GO ORG")
 		End Select
 	End Function
