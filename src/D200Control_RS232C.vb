@@ -514,7 +514,7 @@ Public Class D200Control_RS232C
 		' empty reply and reading starts again on the call after that.
 		If g_flgTimeOut = 0 Then	'１度もタイムアウトが起きていなければ
 			'返事が返ってくるか、指定時間経過までループ
-			Do While (Strings.Right(g_message, 1) <> Chr(13))
+			Do While (Strings.Right(g_message, 1) <> vbCr)
 				'データを受信する
 				g_flgPortOpen = RS232C.ReadFile(g_hComm, g_rDATA, i, lpWorkLong, IntPtr.Zero)
 				If g_flgPortOpen = False Then 					'データ受信が正常に行われなかったならば
@@ -538,9 +538,7 @@ Public Class D200Control_RS232C
 			Timer1.Stop()
 			txtStatus.Text = "通信タイムアウト発生"
 		End If
-		' This literal must stay equal to MAX_TIMEOUT_COUNTER, or the set and clear conditions
-		' would overlap or leave a gap.
-		If intWaitCounter <= 100 Then g_flgTimeOut = 0					'正常な範囲ならば、タイムアウトを解除する
+		If intWaitCounter <= MAX_TIMEOUT_COUNTER Then g_flgTimeOut = 0	'正常な範囲ならば、タイムアウトを解除する
 	End Function
 
 	'********************************************************************
