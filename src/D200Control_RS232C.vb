@@ -92,8 +92,8 @@ Public Class D200Control_RS232C
 	'*
 	'********************************************************************
 	Private Sub rbtOrgMode_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rbtOrgMode.CheckedChanged
-		btnCCW.text = "原点復帰開始"
-		btnCW.text = "原点復帰開始"
+		btnCCW.Text = "原点復帰開始"
+		btnCW.Text = "原点復帰開始"
 		g_flgMode = 2
 		txtStep.Enabled = False
 		cmbOrg.Enabled = True
@@ -204,7 +204,7 @@ Public Class D200Control_RS232C
 			dlgNextWindow.ShowDialog()
 			If dlgNextWindow.OK Then
 				' A non-numeric entry is sent as Position 0, and this command has no Axis prefix.
-				fncSendString("Position " & Val(dlgNextWindow.txtNewPosition.text))
+				fncSendString("Position " & Val(dlgNextWindow.txtNewPosition.Text))
 				Timer1_Tick(Timer1, New System.EventArgs)	'ポジションを更新する
 			End If
 			dlgNextWindow.Close()								'ダイアログボックスを閉じる
